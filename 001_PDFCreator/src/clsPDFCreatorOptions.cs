@@ -1,0 +1,10 @@
+namespace PDFCreator
+{
+    /// <summary>
+    /// The options object that cReadOptions and cReadOptionsFromFile return. Nothing reads its
+    /// members.
+    /// </summary>
+    public interface clsPDFCreatorOptions
+    {
+    }
+}
