@@ -45,7 +45,7 @@ namespace wordtopdf.Tests
 		{
 			timer.Dispose();
 			main.Close();
-			if (Environment.GetEnvironmentVariable("KEEP") == null) Directory.Delete(folder, true);
+			Directory.Delete(folder, true);
 		}
 
 		private void Answer(object sender, EventArgs e)
