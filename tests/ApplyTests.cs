@@ -78,14 +78,7 @@ namespace wordtopdf.Tests
 		[Fact]
 		public void Image_IsDrawnBehindEveryPageWhereTheSettingsPutIt()
 		{
-			string picture = Picture();
-			Assert.True(Settings(dialog =>
-			{
-				Find<CheckBox>(dialog, "chbSInsert").Checked = true;
-				Find<TextBox>(dialog, "txtSFilePath").Text = picture;
-				Find<ComboBox>(dialog, "cbixpos").SelectedItem = "Center";
-				Find<ComboBox>(dialog, "cbiypos").SelectedItem = "Middle";
-			}));
+			Assert.True(Image(Picture(), "Center", "Middle"));
 			itextDll.PdfReader reader = new itextDll.PdfReader(Convert(Docx("logo", TwoPages)));
 
 			for (int page = 1; page <= 2; page++)

@@ -85,6 +85,9 @@ namespace wordtopdf.Tests
 				try
 				{
 					fill(dialog);
+					// The test's own action cancelled the dialog.
+					if (dialog.DialogResult == DialogResult.Cancel)
+						return;
 					int shown = Messages.Count;
 					Find<Button>(dialog, "btnOk").PerformClick();
 					accepted = Messages.Count == shown;
@@ -100,6 +103,20 @@ namespace wordtopdf.Tests
 			if (failure != null)
 				ExceptionDispatchInfo.Capture(failure).Throw();
 			return accepted;
+		}
+
+		/// <summary>
+		/// Stores an image setting with a default position.
+		/// </summary>
+		protected bool Image(string picture, string x, string y)
+		{
+			return Settings(dialog =>
+			{
+				Find<CheckBox>(dialog, "chbSInsert").Checked = true;
+				Find<TextBox>(dialog, "txtSFilePath").Text = picture;
+				Find<ComboBox>(dialog, "cbixpos").SelectedItem = x;
+				Find<ComboBox>(dialog, "cbiypos").SelectedItem = y;
+			});
 		}
 
 		/// <summary>

@@ -31,16 +31,22 @@ namespace wordtopdf.Tests
 			}));
 
 			object[] shown = null;
-			Settings(dialog => shown = new object[]
+			Settings(dialog =>
 			{
-				Find<CheckBox>(dialog, "chbWmInsert").Checked, Find<TextBox>(dialog, "txtWatermark").Text,
-				Find<ComboBox>(dialog, "cboFontSize").Text, Find<Label>(dialog, "lblWmFontColor").BackColor.ToArgb(),
-				Find<TextBox>(dialog, "txtSFilePath").Text, Find<ComboBox>(dialog, "cbixpos").SelectedItem, Find<ComboBox>(dialog, "cbiypos").SelectedItem,
-				Find<TextBox>(dialog, "txtMTitle").Text,
-				Find<TextBox>(dialog, "txtSignFilePath").Text, Find<TextBox>(dialog, "txtpwd").Text,
-				Find<ComboBox>(dialog, "cbosignposi").Text, Find<CheckBox>(dialog, "SigVisible").Checked,
+				shown = new object[]
+				{
+					Find<CheckBox>(dialog, "chbWmInsert").Checked, Find<TextBox>(dialog, "txtWatermark").Text,
+					Find<ComboBox>(dialog, "cboFontSize").Text, Find<Label>(dialog, "lblWmFontColor").BackColor.ToArgb(),
+					Find<TextBox>(dialog, "txtSFilePath").Text, Find<ComboBox>(dialog, "cbixpos").SelectedItem, Find<ComboBox>(dialog, "cbiypos").SelectedItem,
+					Find<TextBox>(dialog, "txtMTitle").Text,
+					Find<TextBox>(dialog, "txtSignFilePath").Text, Find<TextBox>(dialog, "txtpwd").Text,
+					Find<ComboBox>(dialog, "cbosignposi").Text, Find<CheckBox>(dialog, "SigVisible").Checked,
+				};
+				Find<Button>(dialog, "btnCancel").PerformClick();
 			});
 			Assert.Equal(new object[] { true, "DRAFT", "120", Color.Red.ToArgb(), picture, "Center", "Top", "Report", "/tmp/me.pfx", "secret", "Top-Right", true }, shown);
+			// Reopening and cancelling leaves the stored image position as it was.
+			Assert.Equal(new[] { 65, 240 }, new[] { frmMain.siHPosition, frmMain.siVPosition });
 			Assert.Empty(Messages);
 		}
 
@@ -69,15 +75,9 @@ namespace wordtopdf.Tests
 		public void Settings_ImagePositionsAndSizeFallbacks()
 		{
 			string picture = Picture();
-			// Default positions: Center and Middle centre a 40 by 30 image on 85 and 135 mm.
-			Assert.True(Settings(dialog =>
-			{
-				Find<CheckBox>(dialog, "chbSInsert").Checked = true;
-				Find<TextBox>(dialog, "txtSFilePath").Text = picture;
-				Find<ComboBox>(dialog, "cbixpos").SelectedItem = "Center";
-				Find<ComboBox>(dialog, "cbiypos").SelectedItem = "Middle";
-			}));
-			Assert.Equal(new[] { 65, 120, 40, 30 }, new[] { frmMain.siHPosition, frmMain.siVPosition, frmMain.siWidth, frmMain.siHeight });
+			// Default positions: Left and Bottom put a 40 by 30 image in the corner.
+			Assert.True(Image(picture, "Left", "Bottom"));
+			Assert.Equal(new[] { 0, 0, 40, 30 }, new[] { frmMain.siHPosition, frmMain.siVPosition, frmMain.siWidth, frmMain.siHeight });
 
 			// Right and Top put the image's right and top edges at 170 and 270 mm.
 			Assert.True(Settings(dialog =>

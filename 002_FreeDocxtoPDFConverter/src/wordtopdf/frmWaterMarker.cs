@@ -1439,10 +1439,8 @@ namespace wordtopdf
 								// adding half the width back. For example, with width 40, Center
 								// was stored as 85 - 20 = 65, and 65 + 20 = 85 selects "Center".
 								// Right was stored as 170 - 40 = 130, which gives 150 and falls to
-								// "Right". The sum is written back into frmMain.siHPosition
-								// itself.
-								frmMain.siHPosition = frmMain.siHPosition + frmMain.siWidth/2;
-								if(frmMain.siHPosition.ToString()=="85")
+								// "Right".
+								if((frmMain.siHPosition + frmMain.siWidth/2).ToString()=="85")
 								{
 									cbixpos.SelectedItem = "Center";
 								}
@@ -1460,8 +1458,7 @@ namespace wordtopdf
 								// and 120 + 15 = 135 selects "Middle". Top was stored as 270 - 30
 								// = 240, which gives 255 and falls to "Top". Only a stored 0 maps
 								// back to "Bottom".
-								frmMain.siVPosition = frmMain.siVPosition + frmMain.siHeight/2;
-								if(frmMain.siVPosition.ToString()=="135")
+								if((frmMain.siVPosition + frmMain.siHeight/2).ToString()=="135")
 								{
 									cbiypos.SelectedItem = "Middle";
 								}
