@@ -56,6 +56,7 @@ namespace PDFCreator
 
         public void cPrintFile(string Filename)
         {
+            bool ready;
             try
             {
                 List<string> paragraphs = ReadParagraphs(Filename);
@@ -71,18 +72,22 @@ namespace PDFCreator
                     }
                     document.Close();
                 }
+                ready = true;
             }
             catch (Exception)
             {
-                foreach (__clsPDFCreator sink in this.m_ConnectionPoint.Sinks())
-                {
-                    sink.eError();
-                }
-                return;
+                ready = false;
             }
             foreach (__clsPDFCreator sink in this.m_ConnectionPoint.Sinks())
             {
-                sink.eReady();
+                if (ready)
+                {
+                    sink.eReady();
+                }
+                else
+                {
+                    sink.eError();
+                }
             }
         }
 
