@@ -60,7 +60,8 @@ namespace wordtopdf.Tests
 		public void Sign_SignsTheConvertedPdfVisiblyWhereChosen()
 		{
 			Signature(Pfx("secret"), "secret");
-			string pdf = Convert(Docx("contract", Enumerable.Range(1, 80).Select(line => "Clause " + line).ToArray()));
+			string docx = Docx("contract", Enumerable.Range(1, 80).Select(line => "Clause " + line).ToArray());
+			string pdf = Convert(docx);
 
 			Assert.Equal(new[] { "The PDF is saved as " + pdf }, Messages);
 			itextDll.PdfReader reader = new itextDll.PdfReader(pdf);
@@ -77,6 +78,14 @@ namespace wordtopdf.Tests
 			iTextSharp.text.Rectangle page = reader.GetPageSize(2);
 			Assert.Equal(2, box[0]);
 			Assert.True(box[1] > page.Width / 2 && box[2] > page.Height / 2, "the signature is not top right");
+
+			// Reopened, the dialog shows First Page, and Ok signs there; Last Page signs the last again.
+			Assert.True(Settings(dialog => { }));
+			Convert(docx);
+			Assert.Equal(1, new itextDll.PdfReader(pdf).AcroFields.GetFieldPositions(name)[0]);
+			Assert.True(Settings(dialog => Find<RadioButton>(dialog, "rbtnlp").Checked = true));
+			Convert(docx);
+			Assert.Equal(2, new itextDll.PdfReader(pdf).AcroFields.GetFieldPositions(name)[0]);
 		}
 
 		[Fact]

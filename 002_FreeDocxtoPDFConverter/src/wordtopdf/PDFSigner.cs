@@ -55,7 +55,7 @@ namespace iTextSharpSign
 				appearance.Location = frmMain.location;
 				if(frmMain.SignVisibility == true)
 				{
-					int page = (lpSignFlag == true) ? reader.NumberOfPages : 1;
+					int page = (fpSignFlag == true) ? 1 : reader.NumberOfPages;
 					appearance.SetVisibleSignature(SignRectangle(reader.GetPageSize(page)), page, null);
 				}
 				stamper.Close();
