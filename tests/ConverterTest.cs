@@ -29,6 +29,8 @@ namespace wordtopdf.Tests
 		private readonly System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer();
 		private readonly HashSet<Form> answered = new HashSet<Form>();
 		private Action<Form> onDialog;
+		private FileDialog fileDialog;
+		private string fileName;
 
 		protected ConverterTest()
 		{
@@ -61,6 +63,14 @@ namespace wordtopdf.Tests
 				{
 					onDialog(form);
 				}
+				else if (fileDialog != null && form.GetType().Name == "DialogForm" && form.Visible)
+				{
+					// Mono's file dialog: the name goes into its file name box and Open is pressed.
+					FileDialog files = fileDialog;
+					fileDialog = null;
+					((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(files)).Text = fileName;
+					((Button)typeof(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(files)).PerformClick();
+				}
 			}
 		}
 
@@ -70,9 +80,19 @@ namespace wordtopdf.Tests
 		}
 
 		/// <summary>
+		/// Presses the form's button that shows the file dialog in its field, and opens name there.
+		/// </summary>
+		protected void Open(Form form, string field, string button, string name)
+		{
+			fileDialog = (FileDialog)form.GetType().GetField(field, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+			fileName = name;
+			Find<Button>(form, button).PerformClick();
+		}
+
+		/// <summary>
 		/// Opens the settings dialog with the main window's button, lets fill set its controls and
-		/// presses Ok. Returns false when Ok answered with a message and left the dialog open;
-		/// the dialog is then cancelled.
+		/// presses Ok. Returns false when Ok answered with a message; a dialog that Ok left open is
+		/// then cancelled.
 		/// </summary>
 		protected bool Settings(Action<Form> fill)
 		{

@@ -1,4 +1,5 @@
 using System.Drawing;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using Xunit;
@@ -56,7 +57,15 @@ namespace wordtopdf.Tests
 			Assert.False(Settings(dialog => Find<CheckBox>(dialog, "chbWmInsert").Checked = true));
 			Assert.Equal("Please Write WatermarkText", Messages.Last());
 
-			Assert.False(Settings(dialog => Find<CheckBox>(dialog, "chbSInsert").Checked = true));
+			// A file that is no image is refused when it is browsed for.
+			string text = Path.Combine(folder, "notes.txt");
+			File.WriteAllText(text, "no image");
+			Assert.False(Settings(dialog =>
+			{
+				Find<CheckBox>(dialog, "chbSInsert").Checked = true;
+				Find<TabControl>(dialog, "tcWmarker").SelectedTab = Find<TabPage>(dialog, "tpFontImage");
+				Open(dialog, "openFile", "btnSBrowse", text);
+			}));
 			Assert.Equal("please select a image", Messages.Last());
 
 			Assert.False(Settings(dialog => Find<CheckBox>(dialog, "chbSignInsert").Checked = true));
@@ -88,24 +97,29 @@ namespace wordtopdf.Tests
 			}));
 			Assert.Equal(new[] { 120, 240, 50, 30 }, new[] { frmMain.siHPosition, frmMain.siVPosition, frmMain.siWidth, frmMain.siHeight });
 
-			// A zero width falls back to 40, and Ok says so and stays open.
+			// A zero width falls back to 40; Ok says so and saves the rest.
 			Assert.False(Settings(dialog =>
 			{
 				Find<RadioButton>(dialog, "rbicust").Checked = true;
 				Find<TextBox>(dialog, "txtixpos").Text = "12";
 				Find<TextBox>(dialog, "txtiwidth").Text = "0";
+				Find<CheckBox>(dialog, "chbMdInsert").Checked = true;
+				Find<TextBox>(dialog, "txtMTitle").Text = "Logo";
 			}));
 			Assert.Equal("Blank or '0' values for image height/width considered as default values.", Messages.Last());
 			Assert.Equal(new[] { 12, 0, 40, 30 }, new[] { frmMain.siHPosition, frmMain.siVPosition, frmMain.siWidth, frmMain.siHeight });
+			Assert.Equal("Logo", frmMain.mdTitle);
 
-			// A blank position is taken as 0, and Ok says so and stays open.
+			// A blank position is taken as 0; Ok says so and saves the rest.
 			Assert.False(Settings(dialog =>
 			{
 				Find<RadioButton>(dialog, "rbicust").Checked = true;
 				Find<TextBox>(dialog, "txtixpos").Text = "";
+				Find<TextBox>(dialog, "txtMTitle").Text = "Origin";
 			}));
 			Assert.Equal("Blank for X/Y positions considered as '0'.", Messages.Last());
 			Assert.Equal(0, frmMain.siHPosition);
+			Assert.Equal("Origin", frmMain.mdTitle);
 		}
 	}
 }

@@ -79,13 +79,18 @@ namespace wordtopdf.Tests
 			Assert.Equal(2, box[0]);
 			Assert.True(box[1] > page.Width / 2 && box[2] > page.Height / 2, "the signature is not top right");
 
-			// Reopened, the dialog shows First Page, and Ok signs there; Last Page signs the last again.
-			Assert.True(Settings(dialog => { }));
-			Convert(docx);
-			Assert.Equal(1, new itextDll.PdfReader(pdf).AcroFields.GetFieldPositions(name)[0]);
-			Assert.True(Settings(dialog => Find<RadioButton>(dialog, "rbtnlp").Checked = true));
+			// Reopened, the dialog keeps Last Page, also when its box is unticked and ticked again;
+			// First Page signs the first.
+			Assert.True(Settings(dialog =>
+			{
+				Find<CheckBox>(dialog, "chbSignInsert").Checked = false;
+				Find<CheckBox>(dialog, "chbSignInsert").Checked = true;
+			}));
 			Convert(docx);
 			Assert.Equal(2, new itextDll.PdfReader(pdf).AcroFields.GetFieldPositions(name)[0]);
+			Assert.True(Settings(dialog => Find<RadioButton>(dialog, "rbtnfp").Checked = true));
+			Convert(docx);
+			Assert.Equal(1, new itextDll.PdfReader(pdf).AcroFields.GetFieldPositions(name)[0]);
 		}
 
 		[Fact]

@@ -55,7 +55,6 @@ Public Class Track
             ' A new client id per call, so every page view counts as a separate visitor.
             Dim clientId As New User.ClientId(Guid.NewGuid)
             ga.Get(clientId)
-            ga.PostAsync(clientId)
         Catch ex As Exception
             Console.WriteLine(ex)
         End Try

@@ -124,6 +124,10 @@ namespace wordtopdf
 				{
 					components.Dispose();
 				}
+				if (img != null)
+				{
+					img.Dispose();
+				}
 			}
 			base.Dispose( disposing );
 		}
@@ -1036,15 +1040,24 @@ namespace wordtopdf
 			openFile.FilterIndex = 0; 
 			if (openFile.ShowDialog() == System.Windows.Forms.DialogResult.OK) 
 			{
-				txtSFilePath.Text = openFile.FileName;
-				// The bitmap is kept in img. GDI+ keeps the file open while an image loaded with
-				// Image.FromFile is alive.
-				img = (Bitmap)Image.FromFile(openFile.FileName);
-				angle.Enabled=true;
-				// The handler is run once so that an out-of-range value already in the box is
-				// wrapped as soon as an image is chosen.
-				angle_ValueChanged(null, EventArgs.Empty);
-				
+				try
+				{
+					// The bitmap is kept in img. GDI+ keeps the file open while an image loaded
+					// with Image.FromFile is alive, so the one it replaces is disposed first. A
+					// file that is no image throws, and the path box keeps its old text.
+					if(img != null)
+						img.Dispose();
+					img = (Bitmap)Image.FromFile(openFile.FileName);
+					txtSFilePath.Text = openFile.FileName;
+					angle.Enabled=true;
+					// The handler is run once so that an out-of-range value already in the box is
+					// wrapped as soon as an image is chosen.
+					angle_ValueChanged(null, EventArgs.Empty);
+				}
+				catch(Exception ex)
+				{
+					MessageBox.Show(ex.Message,"Word2PDF Converter");
+				}
 			}
 		}
 		#endregion
@@ -1276,21 +1289,18 @@ namespace wordtopdf
 				frmMain.stampFilePath= txtSFilePath.Text;
 				// This check covers both the default and the custom size boxes, whichever mode is
 				// active. The inactive pair normally holds 30/40 or 40/30, because each radio
-				// handler refills the other pair. The return skips reloadflag and Close, so the
-				// dialog stays open and Ok must be pressed again. The frmMain fields assigned
-				// above keep their new values.
+				// handler refills the other pair. The messages only tell the user of the values
+				// assigned above; Ok then goes on and saves the rest.
 				if(txtidefheight.Text=="0" || txtidefheight.Text=="00"  || txtidefwidth.Text=="0" ||  txtidefwidth.Text=="00" || txtiheight.Text=="0" || txtiheight.Text=="00" || txtiwidth.Text=="0" ||  txtiwidth.Text=="00"
 					|| txtidefheight.Text.Trim()=="" || txtidefwidth.Text.Trim()=="" || txtiheight.Text.Trim()==""  || txtiwidth.Text.Trim()=="")
 				{
 					MessageBox.Show("Blank or '0' values for image height/width considered as default values.","Word2PDF Converter",MessageBoxButtons.OK,MessageBoxIcon.Information);					
 					chbSInsert.Focus();
-					return;
 				}
 				if(txtixpos.Text.Trim()=="" || txtiypos.Text.Trim()=="")
 				{
 					MessageBox.Show("Blank for X/Y positions considered as '0'.","Word2PDF Converter",MessageBoxButtons.OK,MessageBoxIcon.Information);					
 					chbSInsert.Focus();
-					return;
 				}
 				
 			}
@@ -1494,6 +1504,9 @@ namespace wordtopdf
 					}
 					if(frmMain.signInsertFlag == true )
 					{
+						// The saved page is restored before the box is checked, because checking
+						// it sets the page flags from the radio buttons.
+						rbtnlp.Checked = PDFSigner.lpSignFlag;
 						chbSignInsert.Checked =true;
 						txtSignFilePath.Text = frmMain.signFilePath;
 						txtpwd.Text=  frmMain.password.ToString();
@@ -1745,9 +1758,10 @@ namespace wordtopdf
 			if (chbSignInsert.Checked == true)
 			{
 				frmMain.signInsertFlag = true;
-				// This matches rbtnfp, which starts checked, so first-page signing is assumed
-				// until a radio button changes.
-				PDFSigner.fpSignFlag = true; 
+				// The page flags follow the radio buttons, so a Last Page choice survives
+				// unticking and reticking the box.
+				PDFSigner.fpSignFlag = rbtnfp.Checked; 
+				PDFSigner.lpSignFlag = rbtnlp.Checked;
 				txtSignFilePath.Enabled=true;
 				lblpwd.Enabled=true;
 				txtpwd.Enabled=true;
