@@ -1295,12 +1295,10 @@ namespace wordtopdf
 					|| txtidefheight.Text.Trim()=="" || txtidefwidth.Text.Trim()=="" || txtiheight.Text.Trim()==""  || txtiwidth.Text.Trim()=="")
 				{
 					MessageBox.Show("Blank or '0' values for image height/width considered as default values.","Word2PDF Converter",MessageBoxButtons.OK,MessageBoxIcon.Information);					
-					chbSInsert.Focus();
 				}
 				if(txtixpos.Text.Trim()=="" || txtiypos.Text.Trim()=="")
 				{
 					MessageBox.Show("Blank for X/Y positions considered as '0'.","Word2PDF Converter",MessageBoxButtons.OK,MessageBoxIcon.Information);					
-					chbSInsert.Focus();
 				}
 				
 			}
