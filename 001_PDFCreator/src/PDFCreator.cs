@@ -298,11 +298,11 @@ namespace PDFCreator
         private void Init()
         {
             IConnectionPoint pCP = null;
-            Guid riid = new Guid(new byte[] { 0x0f, 0x6f, 0x7e, 0xfd, 0xf8, 0xee, 0x67, 70, 0x81, 0x8a, 0xd4, 0xa2, 0x3e, 0xcd, 100, 0x9f });
+            Guid riid = typeof(__clsPDFCreator).GUID;
             // Finds the connection point for this event interface on the source object. The result
             // is used below without a null check.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out pCP);
-            this.m_ConnectionPoint = (IConnectionPoint)pCP;
+            this.m_ConnectionPoint = pCP;
             // A new list comes with each new connection point, so cookies from an earlier
             // connection point are never mixed with this one.
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();

@@ -60,7 +60,7 @@ namespace wordtopdf
 		private System.ComponentModel.Container components = null;
 		private System.Windows.Forms.Label lblAddLogo;
 		private System.Windows.Forms.Label lblwatermark;
-		private System.Windows.Forms.Label lbelSComprasion;
+		private System.Windows.Forms.Label lblSAngle;
 		
 		private System.Windows.Forms.Label lblMdAuthor;
 		private System.Windows.Forms.Label lblMdSubject;
@@ -177,7 +177,7 @@ namespace wordtopdf
             this.pictureBox = new System.Windows.Forms.PictureBox();
             this.angle = new System.Windows.Forms.NumericUpDown();
             this.chbSInsert = new System.Windows.Forms.CheckBox();
-            this.lbelSComprasion = new System.Windows.Forms.Label();
+            this.lblSAngle = new System.Windows.Forms.Label();
             this.tpMetaData = new System.Windows.Forms.TabPage();
             this.gbMdata = new System.Windows.Forms.GroupBox();
             this.chbMdInsert = new System.Windows.Forms.CheckBox();
@@ -481,7 +481,7 @@ namespace wordtopdf
             this.gbStamp.Controls.Add(this.pictureBox);
             this.gbStamp.Controls.Add(this.angle);
             this.gbStamp.Controls.Add(this.chbSInsert);
-            this.gbStamp.Controls.Add(this.lbelSComprasion);
+            this.gbStamp.Controls.Add(this.lblSAngle);
             this.gbStamp.Controls.Add(this.btnSBrowse);
             this.gbStamp.Controls.Add(this.txtSFilePath);
             this.gbStamp.Controls.Add(this.lblAddLogo);
@@ -684,15 +684,15 @@ namespace wordtopdf
             this.chbSInsert.Text = "Insert Image(appears behind page)";
             this.chbSInsert.CheckedChanged += new System.EventHandler(this.chbSInsert_CheckedChanged);
             // 
-            // lbelSComprasion
+            // lblSAngle
             // 
-            this.lbelSComprasion.BackColor = System.Drawing.Color.Transparent;
-            this.lbelSComprasion.Font = new System.Drawing.Font("Arial", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.lbelSComprasion.Location = new System.Drawing.Point(6, 246);
-            this.lbelSComprasion.Name = "lbelSComprasion";
-            this.lbelSComprasion.Size = new System.Drawing.Size(104, 14);
-            this.lbelSComprasion.TabIndex = 0;
-            this.lbelSComprasion.Text = "Logo Angle :";
+            this.lblSAngle.BackColor = System.Drawing.Color.Transparent;
+            this.lblSAngle.Font = new System.Drawing.Font("Arial", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.lblSAngle.Location = new System.Drawing.Point(6, 246);
+            this.lblSAngle.Name = "lblSAngle";
+            this.lblSAngle.Size = new System.Drawing.Size(104, 14);
+            this.lblSAngle.TabIndex = 0;
+            this.lblSAngle.Text = "Logo Angle :";
             // 
             // tpMetaData
             // 
@@ -1072,9 +1072,7 @@ namespace wordtopdf
 		#region To Fill the Font family 
 		private void FilllbFontName()
 		{
-			System.Drawing.Text.InstalledFontCollection installedFontCollection = new System.Drawing.Text.InstalledFontCollection();
-			FontFamily[] families = installedFontCollection.Families;
-			foreach (FontFamily item in families)
+			foreach (FontFamily item in new System.Drawing.Text.InstalledFontCollection().Families)
 			{
 				// GetName(0) returns the family name for the neutral language.
 				cboFontName.Items.Add(item.GetName(0));
@@ -1104,31 +1102,31 @@ namespace wordtopdf
 					txtWatermark.Focus();
 					return;
 				}
-				frmMain.StampStr = txtWatermark.Text.ToString();
+				frmMain.StampStr = txtWatermark.Text;
 				frmMain.wmInsertFlag = true;
 				if(chbWmOutline.Checked == true)
 				{
 					frmMain.wmOutLine=1;
-					// The KeyPress handlers admit only numeric characters and backspace (char 8),
+					// The KeyPress handlers admit only numeric characters and backspace,
 					// and MaxLength is 2, so this parses 0 to 99.
 					if(txtoutlinethick.Text!="")
 						frmMain.wmoutlinethickness=int.Parse(txtoutlinethick.Text);
 					else
-						frmMain.wmoutlinethickness=int.Parse("0");
+						frmMain.wmoutlinethickness=0;
 						
 				}
 				else
 				{
 					frmMain.wmOutLine=0;
 					// When outline is off, thickness is forced to 0 in both the box and frmMain.
-					txtoutlinethick.Text=Convert.ToString(0);
-					frmMain.wmoutlinethickness=int.Parse(txtoutlinethick.Text);
+					txtoutlinethick.Text="0";
+					frmMain.wmoutlinethickness=0;
 				}
 
 				if(cboFontName.Text !="")
-					frmMain.wmFontName = @cboFontName.Text;
+					frmMain.wmFontName = cboFontName.Text;
 				else
-					frmMain.wmFontName = @"Microsoft Sans Serif";
+					frmMain.wmFontName = "Microsoft Sans Serif";
 
 				if(cboFontSize.Text.Trim()!="")
 				{
@@ -1257,33 +1255,33 @@ namespace wordtopdf
 					// rbicust_CheckedChanged selects "Left"/"Top".
 					if(cbixpos.SelectedItem.ToString() == "Left")
 					{
-						frmMain.siHPosition = Convert.ToInt32(0);
+						frmMain.siHPosition = 0;
 					}
 					else if(cbixpos.SelectedItem.ToString() == "Center")
 					{
 						// Integer division centres the image on 85. For example, width 40 gives 85
 						// - 40/2 = 65, and an odd width 41 also gives 65.
-						frmMain.siHPosition = Convert.ToInt32(85 - frmMain.siWidth/2);
+						frmMain.siHPosition = 85 - frmMain.siWidth/2;
 					}
 					else
 					{
 						// The right edge is 170, so width 40 gives a left position of 130.
-						frmMain.siHPosition = Convert.ToInt32(170 - frmMain.siWidth);
+						frmMain.siHPosition = 170 - frmMain.siWidth;
 					}
 					if(cbiypos.SelectedItem.ToString() == "Bottom")
 					{
-						frmMain.siVPosition = Convert.ToInt32(0);
+						frmMain.siVPosition = 0;
 					}
 					else if(cbiypos.SelectedItem.ToString() == "Middle")
 					{
 						// Height 30 gives 135 - 15 = 120, which centres the image on 135.
-						frmMain.siVPosition = Convert.ToInt32(135 - frmMain.siHeight/2);
+						frmMain.siVPosition = 135 - frmMain.siHeight/2;
 					}
 					else
 					{
 						// "Top" puts the image's top edge at 270, so height 30 gives 240. This is
 						// also the branch taken for any item other than "Bottom" or "Middle".
-						frmMain.siVPosition = Convert.ToInt32(270 - frmMain.siHeight);
+						frmMain.siVPosition = 270 - frmMain.siHeight;
 					}
 				}
 				frmMain.stampFilePath= txtSFilePath.Text;
@@ -1330,7 +1328,7 @@ namespace wordtopdf
 
 				if(cbosignposi.Text.Trim()!="")
 				{
-					PDFSigner.SignPosi = Convert.ToString(cbosignposi.Text);
+					PDFSigner.SignPosi = cbosignposi.Text;
 				}
 				else
 				{
@@ -1437,7 +1435,7 @@ namespace wordtopdf
 						else
 						{
 							rbideft.Checked = true;
-							if(frmMain.siHPosition.ToString()=="0")
+							if(frmMain.siHPosition == 0)
 							{
 								cbixpos.SelectedItem = "Left";
 							}
@@ -1448,14 +1446,14 @@ namespace wordtopdf
 								// was stored as 85 - 20 = 65, and 65 + 20 = 85 selects "Center".
 								// Right was stored as 170 - 40 = 130, which gives 150 and falls to
 								// "Right".
-								if((frmMain.siHPosition + frmMain.siWidth/2).ToString()=="85")
+								if(frmMain.siHPosition + frmMain.siWidth/2 == 85)
 								{
 									cbixpos.SelectedItem = "Center";
 								}
 								else
 									cbixpos.SelectedItem = "Right";
 							}
-							if(frmMain.siVPosition.ToString()=="0")
+							if(frmMain.siVPosition == 0)
 							{
 								cbiypos.SelectedItem = "Bottom";
 							}
@@ -1466,7 +1464,7 @@ namespace wordtopdf
 								// and 120 + 15 = 135 selects "Middle". Top was stored as 270 - 30
 								// = 240, which gives 255 and falls to "Top". Only a stored 0 maps
 								// back to "Bottom".
-								if((frmMain.siVPosition + frmMain.siHeight/2).ToString()=="135")
+								if(frmMain.siVPosition + frmMain.siHeight/2 == 135)
 								{
 									cbiypos.SelectedItem = "Middle";
 								}
@@ -1507,17 +1505,17 @@ namespace wordtopdf
 						rbtnlp.Checked = PDFSigner.lpSignFlag;
 						chbSignInsert.Checked =true;
 						txtSignFilePath.Text = frmMain.signFilePath;
-						txtpwd.Text=  frmMain.password.ToString();
-						txtreason.Text=  frmMain.reason.ToString();
-						txtlocation.Text= frmMain.location.ToString();
+						txtpwd.Text=  frmMain.password;
+						txtreason.Text=  frmMain.reason;
+						txtlocation.Text= frmMain.location;
 						// An empty SignPosi falls back to "Bottom-Left", the same value
 						// btnOk_Click uses.
 						if (PDFSigner.SignPosi == "")
 							cbosignposi.Text = "Bottom-Left";
 						else
-							cbosignposi.Text = PDFSigner.SignPosi.ToString();
+							cbosignposi.Text = PDFSigner.SignPosi;
 
-						if (frmMain.SignVisibility.ToString() == "True")
+						if (frmMain.SignVisibility == true)
 							SigVisible.Checked = true;
 						else
 							SigVisible.Checked = false;
@@ -1633,7 +1631,7 @@ namespace wordtopdf
 				rbideft.Enabled = true;
 				rbicust.Enabled = true;
 				lblAddLogo.Enabled = true;
-				lbelSComprasion.Enabled = true;			
+				lblSAngle.Enabled = true;			
 			}
 			else
 			{
@@ -1709,7 +1707,7 @@ namespace wordtopdf
 			txtidefwidth.Enabled = false;
 			rbicust.Enabled = false;
 			rbideft.Enabled = false;
-			lbelSComprasion.Enabled = false;
+			lblSAngle.Enabled = false;
 			lblAddLogo.Enabled = false;
 		}
 		#endregion
@@ -1827,7 +1825,7 @@ namespace wordtopdf
 			// second call changes nothing.
 			if (angle.Value > 359.9M)
 			{
-				angle.Value = 00;
+				angle.Value = 0;
 			} 
 			else if (angle.Value <0.0M)
 			{
@@ -1866,43 +1864,42 @@ namespace wordtopdf
 		private void txtoutlinethick_KeyPress(object sender, KeyPressEventArgs e)
 		{
 			// Char.IsNumber accepts any Unicode numeric character, not only ASCII digits.
-			// Character 8 is backspace.
-			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)8))
+			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)Keys.Back))
 				e.Handled = true;	
 		}
 
 		private void txtidefheight_KeyPress(object sender, KeyPressEventArgs e)
 		{
-			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)8))
+			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)Keys.Back))
 				e.Handled = true;	
 		}
 
 		private void txtidefwidth_KeyPress(object sender, KeyPressEventArgs e)
 		{
-			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)8))
+			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)Keys.Back))
 				e.Handled = true;	
 		}
 		private void txtixpos_KeyPress(object sender, KeyPressEventArgs e)
 		{
-			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)8))
+			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)Keys.Back))
 				e.Handled = true;	
 		}
 
 		private void txtiypos_KeyPress(object sender, KeyPressEventArgs e)
 		{
-			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)8))
+			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)Keys.Back))
 				e.Handled = true;	
 		}
 
 		private void txtiheight_KeyPress(object sender, KeyPressEventArgs e)
 		{
-			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)8))
+			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)Keys.Back))
 				e.Handled = true;	
 		}
 
 		private void txtiwidth_KeyPress(object sender, KeyPressEventArgs e)
 		{
-			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)8))
+			if(!(Char.IsNumber (e.KeyChar) || e.KeyChar == (char)Keys.Back))
 				e.Handled = true;	
 		}
 		#endregion
